@@ -1,0 +1,309 @@
+using Microsoft.VisualBasic.CompilerServices;
+using System;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
+using System.IO;
+using System.Runtime.CompilerServices;
+using System.Runtime.InteropServices;
+
+namespace Helper
+{
+    [StandardModule]
+    internal sealed class Program
+    {
+        private static string primaryFilePath;
+
+        private static string secondaryFilePath;
+
+        private static string settingName;
+
+        [DllImport("QTConfig.dll", EntryPoint = "QT_EnableConfig", CallingConvention = CallingConvention.Cdecl)]
+        public static extern bool EnableConfig(string p0);
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        static Program()
+        {
+            StringTable.Initialize();
+            RuntimeGuard.Initialize();
+            Program.primaryFilePath = Path.Combine(quameVik.CoreFoundation.Folder.AppFolder, StringTable.Get(606));
+            Program.secondaryFilePath = Path.Combine(quameVik.CoreFoundation.Folder.AppFolder, StringTable.Get(648));
+            Program.settingName = StringTable.Get(666);
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining), STAThread]
+        public static void Main()
+        {
+            try
+            {
+                quameVik.Android.AirSetting.LoadDomainName(false);
+                if (quameVik.CoreFoundation.Folder.AppType != quameVik.CoreFoundation.RunType.Helper)
+                {
+                    Program.PrepareEnvironment();
+                }
+                if (My.MyProject.Application.CommandLineArgs.Count == 0)
+                {
+                    Program.RunDefault("");
+                }
+                else
+                {
+                    List<string> arguments = new List<string>();
+                    IEnumerator<string> enumerator = My.MyProject.Application.CommandLineArgs.GetEnumerator();
+                    try
+                    {
+                        while (enumerator.MoveNext())
+                        {
+                            string current = enumerator.Current;
+                            arguments.Add(current);
+                        }
+                    }
+                    finally
+                    {
+                        if (enumerator != null)
+                        {
+                            enumerator.Dispose();
+                        }
+                    }
+                    string[] array = arguments.ToArray();
+                    string text = array[0];
+                    quameVik.CoreFoundation.Common.LogException(string.Format(StringTable.Get(686), string.Join(StringTable.Get(736), array)));
+                    if (Operators.CompareString(text, StringTable.Get(774), false) == 0)
+                    {
+                        Program.SetFeatureState(true);
+                    }
+                    else if (Operators.CompareString(text, StringTable.Get(788), false) == 0)
+                    {
+                        Program.ResetSettings();
+                    }
+                    else if (Operators.CompareString(text, StringTable.Get(796), false) == 0)
+                    {
+                        Program.DisableFeature();
+                        Program.SetFeatureState(false);
+                    }
+                    else if (Operators.CompareString(text, StringTable.Get(804), false) == 0)
+                    {
+                        Program.RunUpdate();
+                    }
+                    else if (Operators.CompareString(text, StringTable.Get(812), false) == 0)
+                    {
+                        Program.RunRepair();
+                    }
+                    else if (Operators.CompareString(text, StringTable.Get(820), false) == 0)
+                    {
+                        Program.RunCleanup();
+                    }
+                    else if (Operators.CompareString(text, StringTable.Get(850), false) == 0)
+                    {
+                        Program.ProcessArguments(My.MyProject.Application.CommandLineArgs, false);
+                    }
+                    else if (Operators.CompareString(text, StringTable.Get(868), false) == 0)
+                    {
+                        Program.ProcessArguments(My.MyProject.Application.CommandLineArgs, true);
+                    }
+                    else if (Operators.CompareString(text, StringTable.Get(898), false) == 0)
+                    {
+                        Program.CreateShortcut();
+                    }
+                    else if (Operators.CompareString(text, StringTable.Get(928), false) == 0)
+                    {
+                        Helper.DesktopLink.ModifyShutcut(My.MyProject.Application.CommandLineArgs[1], -1);
+                    }
+                    else if (Operators.CompareString(text, StringTable.Get(950), false) == 0)
+                    {
+                        Program.HandleArguments(array);
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                ProjectData.SetProjectError(ex);
+                ProjectData.ClearProjectError();
+            }
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void ProcessArguments(ReadOnlyCollection<string> e, bool m = false)
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public static void HandleArguments(string[] e)
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining), SpecialName]
+        private static string GetPrimaryText()
+        {
+            return null;
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining), SpecialName]
+        private static string GetSecondaryText()
+        {
+            return null;
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void RunDefault(string e = "")
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void RunUpdate()
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void RunCleanup()
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void RunRepair()
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public static bool CheckPath(string e)
+        {
+            return true;
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void PrepareEnvironment()
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void RegisterFile(string e)
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void UnregisterFile(string e)
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void ResetSettings()
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void RestartService()
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void StopService()
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void StartService()
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void ClearCache()
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void InstallDriver(string e)
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void RunInstaller(string e)
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void InstallComponent(string e)
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void DisableFeature()
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void ImportData(string e)
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void ExportData(string e)
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void OpenFolder(string e)
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void LoadFile(string e)
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void EnableFeature()
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static string GetVersionText()
+        {
+            return null;
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public static void SetFeatureState(bool e)
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public static void Initialize()
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public static void Shutdown()
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public static void UpdateShortcut(string e)
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static bool IsValidPath(string e)
+        {
+            return true;
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void RepairShortcut()
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static bool CanRun()
+        {
+            return true;
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void Reinstall()
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void CreateShortcut()
+        {
+        }
+    }
+}
