@@ -69,7 +69,7 @@ Public Class AirDroidHelperInterface
     End Sub
 
     Public Shared Sub BringLiveUpdateToFront()
-        If updateForm Is Nothing Then
+        If updateForm Is Nothing OrElse updateForm.IsDisposed Then
             Return
         End If
 
