@@ -123,11 +123,18 @@ namespace Helper
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void ProcessArguments(ReadOnlyCollection<string> e, bool m = false)
         {
+            Helper.AirDroidHelperInterface.OnForceUpgrade += (sender, args) => Program.RunUpdate();
+            Helper.AirDroidHelperInterface.CheckUpdate(new List<string>(e), true, m, null);
+            if (System.Windows.Forms.Application.OpenForms.Count > 0)
+            {
+                System.Windows.Forms.Application.Run(System.Windows.Forms.Application.OpenForms[0]);
+            }
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void HandleArguments(string[] e)
         {
+            Program.RunDefault(string.Join(" ", e, 1, e.Length - 1));
         }
 
         [MethodImpl(MethodImplOptions.NoInlining), SpecialName]
@@ -145,21 +152,36 @@ namespace Helper
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void RunDefault(string e = "")
         {
+            if (!File.Exists(Program.primaryFilePath))
+            {
+                quameVik.CoreFoundation.Common.LogException("No program at " + Program.primaryFilePath, "RunDefault");
+                return;
+            }
+            System.Diagnostics.Process.Start(Program.primaryFilePath, e);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void RunUpdate()
         {
+            if (!File.Exists(Program.secondaryFilePath))
+            {
+                quameVik.CoreFoundation.Common.LogException("No update package at " + Program.secondaryFilePath, "RunUpdate");
+                return;
+            }
+            System.Diagnostics.Process.Start(Program.secondaryFilePath);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void RunCleanup()
         {
+            File.Delete(Program.secondaryFilePath);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void RunRepair()
         {
+            Program.CreateShortcut();
+            Program.SetFeatureState(true);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -186,6 +208,7 @@ namespace Helper
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void ResetSettings()
         {
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\\" + Program.settingName, false);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -226,6 +249,11 @@ namespace Helper
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void DisableFeature()
         {
+            string shortcut = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), Program.settingName + ".url");
+            if (File.Exists(shortcut))
+            {
+                File.Delete(shortcut);
+            }
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -262,6 +290,17 @@ namespace Helper
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void SetFeatureState(bool e)
         {
+            using (Microsoft.Win32.RegistryKey key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\Microsoft\\Windows\\CurrentVersion\\Run"))
+            {
+                if (e)
+                {
+                    key.SetValue(Program.settingName, "\"" + Program.primaryFilePath + "\"");
+                }
+                else
+                {
+                    key.DeleteValue(Program.settingName, false);
+                }
+            }
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -304,6 +343,9 @@ namespace Helper
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void CreateShortcut()
         {
+            string desktop = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory);
+            Directory.CreateDirectory(desktop);
+            File.WriteAllLines(Path.Combine(desktop, Program.settingName + ".url"), new string[] { "[InternetShortcut]", "URL=file:///" + Program.primaryFilePath, "IconFile=" + Program.primaryFilePath, "IconIndex=0" });
         }
     }
 }
