@@ -1,7 +1,6 @@
 // Stand-in for the quameVik.CoreFoundation library that the program's maker ships apart:
 // only the members that this project calls.
 using System;
-using System.IO;
 using System.Reflection;
 
 namespace quameVik.CoreFoundation
