@@ -48,11 +48,12 @@ Public Class UpdateWindowTests
     End Sub
 
     <Test>
-    Public Sub OpensNoWindowForTooFewEntriesOrNoSkinFile()
+    Public Sub OpensNoWindowForTooFewEntriesOrNoSkinButOneForASkinDirectory()
         Check("850", "/notify", skin, "Version 2", "Ready")
-        Check("850", "/notify", Path.GetTempPath(), "Version 2", "Ready", "Fixes")
         Check("850", "/notify", skin & ".missing", "Version 2", "Ready", "Fixes")
         Assert.That(Application.OpenForms.Count, [Is].EqualTo(0))
+        Check("850", "/notify", Path.GetTempPath(), "Version 2", "Ready", "Fixes")
+        Assert.That(Window().Text, [Is].EqualTo("Version 2"))
     End Sub
 
     <Test>

@@ -26,9 +26,9 @@ Public Class AirDroidHelperInterface
                 blnIsNotify = True
             End If
             strSkinDir = myArg(2)
-            ' The skin path must name an existing file; a directory or a missing path ends the
-            ' call silently.
-            If Not System.IO.File.Exists(strSkinDir) Then
+            ' The skin path must name an existing file or directory; a missing path ends the call
+            ' silently.
+            If Not System.IO.File.Exists(strSkinDir) AndAlso Not System.IO.Directory.Exists(strSkinDir) Then
                 Return
             End If
 

@@ -19,7 +19,7 @@ Public Class ProcForm
         ' A forced update can't be put off: no close box and no Later button.
         ControlBox = Not blnIsForce
 
-        Controls.Add(New PictureBox With {.Image = Image.FromFile(strSkinDir), .SizeMode = PictureBoxSizeMode.Zoom, .Bounds = New Rectangle(10, 10, 64, 64)})
+        Controls.Add(New PictureBox With {.Image = If(System.IO.File.Exists(strSkinDir), Image.FromFile(strSkinDir), Nothing), .SizeMode = PictureBoxSizeMode.Zoom, .Bounds = New Rectangle(10, 10, 64, 64)})
         Controls.Add(New Label With {.Text = strUpdateHeadInfo, .Bounds = New Rectangle(84, 10, 306, 64)})
         Controls.Add(New TextBox With {.Text = strUpdateInfo, .Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Vertical, .Bounds = New Rectangle(10, 84, 380, 166)})
 
