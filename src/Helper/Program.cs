@@ -11,11 +11,11 @@ namespace Helper
     [StandardModule]
     internal sealed class Program
     {
-        private static string primaryFilePath;
+        private static string programPath;
 
-        private static string secondaryFilePath;
+        private static string updatePackagePath;
 
-        private static string settingName;
+        private static string programName;
 
         [DllImport("QTConfig.dll", EntryPoint = "QT_EnableConfig", CallingConvention = CallingConvention.Cdecl)]
         public static extern bool EnableConfig(string p0);
@@ -25,9 +25,9 @@ namespace Helper
         {
             StringTable.Initialize();
             RuntimeGuard.Initialize();
-            Program.primaryFilePath = Path.Combine(quameVik.CoreFoundation.Folder.AppFolder, StringTable.Get(606));
-            Program.secondaryFilePath = Path.Combine(quameVik.CoreFoundation.Folder.AppFolder, StringTable.Get(648));
-            Program.settingName = StringTable.Get(666);
+            Program.programPath = Path.Combine(quameVik.CoreFoundation.Folder.AppFolder, StringTable.Get(606));
+            Program.updatePackagePath = Path.Combine(quameVik.CoreFoundation.Folder.AppFolder, StringTable.Get(648));
+            Program.programName = StringTable.Get(666);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining), STAThread]
@@ -152,29 +152,29 @@ namespace Helper
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void RunDefault(string e = "")
         {
-            if (!File.Exists(Program.primaryFilePath))
+            if (!File.Exists(Program.programPath))
             {
-                quameVik.CoreFoundation.Common.LogException("No program at " + Program.primaryFilePath, "RunDefault");
+                quameVik.CoreFoundation.Common.LogException("No program at " + Program.programPath, "RunDefault");
                 return;
             }
-            System.Diagnostics.Process.Start(Program.primaryFilePath, e);
+            System.Diagnostics.Process.Start(Program.programPath, e);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void RunUpdate()
         {
-            if (!File.Exists(Program.secondaryFilePath))
+            if (!File.Exists(Program.updatePackagePath))
             {
-                quameVik.CoreFoundation.Common.LogException("No update package at " + Program.secondaryFilePath, "RunUpdate");
+                quameVik.CoreFoundation.Common.LogException("No update package at " + Program.updatePackagePath, "RunUpdate");
                 return;
             }
-            System.Diagnostics.Process.Start(Program.secondaryFilePath);
+            System.Diagnostics.Process.Start(Program.updatePackagePath);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void RunCleanup()
         {
-            File.Delete(Program.secondaryFilePath);
+            File.Delete(Program.updatePackagePath);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -208,7 +208,7 @@ namespace Helper
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void ResetSettings()
         {
-            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\\" + Program.settingName, false);
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\\" + Program.programName, false);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -249,7 +249,7 @@ namespace Helper
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void DisableFeature()
         {
-            string shortcut = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), Program.settingName + ".url");
+            string shortcut = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), Program.programName + ".url");
             if (File.Exists(shortcut))
             {
                 File.Delete(shortcut);
@@ -294,11 +294,11 @@ namespace Helper
             {
                 if (e)
                 {
-                    key.SetValue(Program.settingName, "\"" + Program.primaryFilePath + "\"");
+                    key.SetValue(Program.programName, "\"" + Program.programPath + "\"");
                 }
                 else
                 {
-                    key.DeleteValue(Program.settingName, false);
+                    key.DeleteValue(Program.programName, false);
                 }
             }
         }
@@ -345,7 +345,7 @@ namespace Helper
         {
             string desktop = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory);
             Directory.CreateDirectory(desktop);
-            File.WriteAllLines(Path.Combine(desktop, Program.settingName + ".url"), new string[] { "[InternetShortcut]", "URL=file:///" + Program.primaryFilePath, "IconFile=" + Program.primaryFilePath, "IconIndex=0" });
+            File.WriteAllLines(Path.Combine(desktop, Program.programName + ".url"), new string[] { "[InternetShortcut]", "URL=file:///" + Program.programPath, "IconFile=" + Program.programPath, "IconIndex=0" });
         }
     }
 }
