@@ -68,7 +68,7 @@ namespace Helper
                     quameVik.CoreFoundation.Common.LogException(string.Format(StringTable.Get(686), string.Join(StringTable.Get(736), array)));
                     if (Operators.CompareString(text, StringTable.Get(774), false) == 0)
                     {
-                        Program.SetFeatureState(true);
+                        Program.SetStartWithWindows(true);
                     }
                     else if (Operators.CompareString(text, StringTable.Get(788), false) == 0)
                     {
@@ -76,8 +76,8 @@ namespace Helper
                     }
                     else if (Operators.CompareString(text, StringTable.Get(796), false) == 0)
                     {
-                        Program.DisableFeature();
-                        Program.SetFeatureState(false);
+                        Program.DeleteShortcut();
+                        Program.SetStartWithWindows(false);
                     }
                     else if (Operators.CompareString(text, StringTable.Get(804), false) == 0)
                     {
@@ -93,11 +93,11 @@ namespace Helper
                     }
                     else if (Operators.CompareString(text, StringTable.Get(850), false) == 0)
                     {
-                        Program.ProcessArguments(My.MyProject.Application.CommandLineArgs, false);
+                        Program.ShowUpdateWindow(My.MyProject.Application.CommandLineArgs, false);
                     }
                     else if (Operators.CompareString(text, StringTable.Get(868), false) == 0)
                     {
-                        Program.ProcessArguments(My.MyProject.Application.CommandLineArgs, true);
+                        Program.ShowUpdateWindow(My.MyProject.Application.CommandLineArgs, true);
                     }
                     else if (Operators.CompareString(text, StringTable.Get(898), false) == 0)
                     {
@@ -121,10 +121,10 @@ namespace Helper
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private static void ProcessArguments(ReadOnlyCollection<string> e, bool m = false)
+        private static void ShowUpdateWindow(ReadOnlyCollection<string> arguments, bool canForceUpgrade = false)
         {
             Helper.AirDroidHelperInterface.OnForceUpgrade += (sender, args) => Program.RunUpdate();
-            Helper.AirDroidHelperInterface.CheckUpdate(new List<string>(e), true, m, null);
+            Helper.AirDroidHelperInterface.CheckUpdate(new List<string>(arguments), true, canForceUpgrade, null);
             if (System.Windows.Forms.Application.OpenForms.Count > 0)
             {
                 System.Windows.Forms.Application.Run(System.Windows.Forms.Application.OpenForms[0]);
@@ -132,9 +132,9 @@ namespace Helper
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        public static void HandleArguments(string[] e)
+        public static void HandleArguments(string[] arguments)
         {
-            Program.RunDefault(string.Join(" ", e, 1, e.Length - 1));
+            Program.RunDefault(string.Join(" ", arguments, 1, arguments.Length - 1));
         }
 
         [MethodImpl(MethodImplOptions.NoInlining), SpecialName]
@@ -150,14 +150,14 @@ namespace Helper
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private static void RunDefault(string e = "")
+        private static void RunDefault(string arguments = "")
         {
             if (!File.Exists(Program.programPath))
             {
                 quameVik.CoreFoundation.Common.LogException("No program at " + Program.programPath, "RunDefault");
                 return;
             }
-            System.Diagnostics.Process.Start(Program.programPath, e);
+            System.Diagnostics.Process.Start(Program.programPath, arguments);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -181,7 +181,7 @@ namespace Helper
         private static void RunRepair()
         {
             Program.CreateShortcut();
-            Program.SetFeatureState(true);
+            Program.SetStartWithWindows(true);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -247,7 +247,7 @@ namespace Helper
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private static void DisableFeature()
+        private static void DeleteShortcut()
         {
             string shortcut = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), Program.programName + ".url");
             if (File.Exists(shortcut))
@@ -288,11 +288,11 @@ namespace Helper
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        public static void SetFeatureState(bool e)
+        public static void SetStartWithWindows(bool enable)
         {
             using (Microsoft.Win32.RegistryKey key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\Microsoft\\Windows\\CurrentVersion\\Run"))
             {
-                if (e)
+                if (enable)
                 {
                     key.SetValue(Program.programName, "\"" + Program.programPath + "\"");
                 }
