@@ -8,11 +8,11 @@ namespace Helper
     internal static class DesktopLink
     {
         [MethodImpl(MethodImplOptions.NoInlining)]
-        public static void ModifyShutcut(string path, int iconIndex)
+        public static void ModifyShortcut(string path, int iconIndex)
         {
             if (!File.Exists(path))
             {
-                quameVik.CoreFoundation.Common.LogException("No shortcut at " + path, "ModifyShutcut");
+                quameVik.CoreFoundation.Common.LogException("No shortcut at " + path, "ModifyShortcut");
                 return;
             }
             // A negative index names the icon by its resource id; every other line stays as it was.

@@ -105,7 +105,7 @@ namespace Helper
                     }
                     else if (Operators.CompareString(text, StringTable.Get(928), false) == 0)
                     {
-                        Helper.DesktopLink.ModifyShutcut(My.MyProject.Application.CommandLineArgs[1], -1);
+                        Helper.DesktopLink.ModifyShortcut(My.MyProject.Application.CommandLineArgs[1], -1);
                     }
                     else if (Operators.CompareString(text, StringTable.Get(950), false) == 0)
                     {
