@@ -47,21 +47,9 @@ namespace Helper
                 else
                 {
                     List<string> arguments = new List<string>();
-                    IEnumerator<string> enumerator = My.MyProject.Application.CommandLineArgs.GetEnumerator();
-                    try
+                    foreach (string current in My.MyProject.Application.CommandLineArgs)
                     {
-                        while (enumerator.MoveNext())
-                        {
-                            string current = enumerator.Current;
-                            arguments.Add(current);
-                        }
-                    }
-                    finally
-                    {
-                        if (enumerator != null)
-                        {
-                            enumerator.Dispose();
-                        }
+                        arguments.Add(current);
                     }
                     string[] array = arguments.ToArray();
                     string text = array[0];
