@@ -52,59 +52,57 @@ namespace Helper
                         arguments.Add(current);
                     }
                     string[] array = arguments.ToArray();
-                    string text = array[0];
+                    string command = array[0];
                     quameVik.CoreFoundation.Common.LogException(string.Format(StringTable.Get(686), string.Join(StringTable.Get(736), array)));
-                    if (Operators.CompareString(text, StringTable.Get(774), false) == 0)
+                    if (command == StringTable.Get(774))
                     {
                         Program.SetStartWithWindows(true);
                     }
-                    else if (Operators.CompareString(text, StringTable.Get(788), false) == 0)
+                    else if (command == StringTable.Get(788))
                     {
                         Program.ResetSettings();
                     }
-                    else if (Operators.CompareString(text, StringTable.Get(796), false) == 0)
+                    else if (command == StringTable.Get(796))
                     {
                         Program.DeleteShortcut();
                         Program.SetStartWithWindows(false);
                     }
-                    else if (Operators.CompareString(text, StringTable.Get(804), false) == 0)
+                    else if (command == StringTable.Get(804))
                     {
                         Program.RunUpdate();
                     }
-                    else if (Operators.CompareString(text, StringTable.Get(812), false) == 0)
+                    else if (command == StringTable.Get(812))
                     {
                         Program.RunRepair();
                     }
-                    else if (Operators.CompareString(text, StringTable.Get(820), false) == 0)
+                    else if (command == StringTable.Get(820))
                     {
                         Program.RunCleanup();
                     }
-                    else if (Operators.CompareString(text, StringTable.Get(850), false) == 0)
+                    else if (command == StringTable.Get(850))
                     {
                         Program.ShowUpdateWindow(My.MyProject.Application.CommandLineArgs, false);
                     }
-                    else if (Operators.CompareString(text, StringTable.Get(868), false) == 0)
+                    else if (command == StringTable.Get(868))
                     {
                         Program.ShowUpdateWindow(My.MyProject.Application.CommandLineArgs, true);
                     }
-                    else if (Operators.CompareString(text, StringTable.Get(898), false) == 0)
+                    else if (command == StringTable.Get(898))
                     {
                         Program.CreateShortcut();
                     }
-                    else if (Operators.CompareString(text, StringTable.Get(928), false) == 0)
+                    else if (command == StringTable.Get(928))
                     {
                         Helper.DesktopLink.ModifyShortcut(My.MyProject.Application.CommandLineArgs[1], -1);
                     }
-                    else if (Operators.CompareString(text, StringTable.Get(950), false) == 0)
+                    else if (command == StringTable.Get(950))
                     {
                         Program.HandleArguments(array);
                     }
                 }
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(ex);
-                ProjectData.ClearProjectError();
             }
         }
 
