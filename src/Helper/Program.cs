@@ -1,4 +1,3 @@
-using Microsoft.VisualBasic.CompilerServices;
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
@@ -8,8 +7,7 @@ using System.Runtime.InteropServices;
 
 namespace Helper
 {
-    [StandardModule]
-    internal sealed class Program
+    internal static class Program
     {
         private static string programPath;
 
