@@ -77,7 +77,6 @@ Public Class AirDroidHelperInterface
         ' Setting TopMost and then clearing it raises the window above other applications without
         ' leaving it pinned on top.
         updateForm.TopMost = True
-        updateForm.TopMost = True
         updateForm.TopMost = False
     End Sub
 
